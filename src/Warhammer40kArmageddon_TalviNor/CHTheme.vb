@@ -161,7 +161,7 @@ Friend NotInheritable Class CHGroupBox
     Inherits ContainerControl
     Sub New()
         MyBase.New()
-        SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
+        SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor, True)
         BackColor = Color.Transparent
         DoubleBuffered = True
     End Sub
