@@ -86,7 +86,7 @@ Namespace DalreTix
             If e.Index < 0 Then Exit Sub
             e.DrawBackground()
             e.DrawFocusRectangle()
-            If InStr(e.State.ToString, CInt(DrawItemState.Selected)) > 0 Then
+            If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 If LBox.Items.Count > 0 Then
                     e.Graphics.FillRectangle(Brushes.Black, e.Bounds)
                     Dim ItemArea As New Rectangle(e.Bounds.Location, New Size(e.Bounds.Width + 75, e.Bounds.Height))
@@ -157,11 +157,11 @@ Namespace DalreTix
             Blend.Colors = {Color.Transparent, Color.Black, Color.Black, Color.Transparent}
             Blend2.Colors = {Color.Transparent, Color.Orange, Color.Orange, Color.Orange, Color.Transparent}
             If _Orientation = Windows.Forms.Orientation.Horizontal Then
-                DrawGradient(Blend, 0, 0, 0, Height)
-                DrawGradient(Blend2, 0, 0, 0, Height)
+                DrawGradient(Blend, 0, 0, Width, Height)
+                DrawGradient(Blend2, 0, 0, Width, Height)
             Else
-                DrawGradient(Blend, 0, 0, Width, 0, 0.0F)
-                DrawGradient(Blend2, 0, 0, Width, 0, 0.0F)
+                DrawGradient(Blend, 0, 0, Width, Height, 0.0F)
+                DrawGradient(Blend2, 0, 0, Width, Height, 0.0F)
             End If
         End Sub
     End Class
@@ -250,25 +250,13 @@ Namespace DalreTix
             End Get
             Set(ByVal v As Boolean)
                 _Checked = v
-                InvalidateControls()
                 RaiseEvent CheckedChanged(Me)
                 Invalidate()
             End Set
         End Property
         Event CheckedChanged(ByVal sender As Object)
-        Protected Overrides Sub OnCreation()
-            InvalidateControls()
-        End Sub
-        Private Sub InvalidateControls()
-            If Not IsHandleCreated OrElse Not _Checked Then Return
-            For Each C As Control In Parent.Controls
-                If C IsNot Me AndAlso TypeOf C Is CHRadio Then
-                    DirectCast(C, CHRadio).Checked = False
-                End If
-            Next
-        End Sub
         Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
-            If Not _Checked Then Checked = True
+            Checked = Not _Checked
             MyBase.OnMouseDown(e)
         End Sub
         Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -367,6 +355,7 @@ Namespace DalreTix
             End Get
             Set(ByVal v As Boolean)
                 _Mulitline = v
+                Txt.Multiline = v
             End Set
         End Property
         Private _PassMask As Boolean
