@@ -20,10 +20,10 @@ Public Class MendTests
         Dim C As New CHCheckBox
         Using F As Form = OnForm(R, C)
             R.Checked = True
-            Raise(C, "OnMouseDown", LeftDown)
+            Click(C)
             Assert.True(C.Checked)
             Assert.True(R.Checked)
-            Raise(C, "OnMouseDown", LeftDown)
+            Click(C)
             Assert.False(C.Checked)
         End Using
     End Sub
