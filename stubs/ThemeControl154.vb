@@ -28,7 +28,7 @@ MustInherit Class ThemeControl154
     Protected MustOverride Sub PaintHook()
 
     ''' <summary>
-    ''' Runs once the control's handle exists, when Parent is set.
+    ''' Runs once the control's handle exists.
     ''' </summary>
     Protected Overridable Sub OnCreation()
     End Sub
