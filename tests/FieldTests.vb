@@ -75,7 +75,8 @@ Public Class FieldTests
 
     ''' <summary>
     ''' Each of the first three boxes shows "A": as its selected item, as its first item, and as
-    ''' the placeholder of an empty list.
+    ''' the placeholder of an empty list. A box whose selected item is not a String shows that
+    ''' item's text.
     ''' </summary>
     <Fact>
     Public Sub ComboboxShowsTheSelectedOrFirstItemOrA()
@@ -83,12 +84,17 @@ Public Class FieldTests
         Selected.Items.AddRange({"B", "A"})
         First.Items.AddRange({"A", "B"})
         Other.Items.Add("B")
-        Using F As Form = OnForm(Selected, First, Empty, Other)
+        Dim Record As New CHCombobox, RecordText As New CHCombobox
+        Record.Items.Add(New Point(1, 2))
+        RecordText.Items.Add(New Point(1, 2).ToString)
+        Using F As Form = OnForm(Selected, First, Empty, Other, Record, RecordText)
             Selected.SelectedIndex = 1
+            Record.SelectedIndex = 0
             Dim Shown As List(Of Color) = Pixels(Painted(Empty))
             Assert.Equal(Shown, Pixels(Painted(Selected)))
             Assert.Equal(Shown, Pixels(Painted(First)))
             Assert.NotEqual(Shown, Pixels(Painted(Other)))
+            Assert.Equal(Pixels(Painted(RecordText)), Pixels(Painted(Record)))
         End Using
     End Sub
 End Class

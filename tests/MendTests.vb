@@ -20,11 +20,14 @@ Public Class MendTests
         Dim C As New CHCheckBox
         Using F As Form = OnForm(R, C)
             R.Checked = True
+            Dim Box As New Rectangle(1, 1, 15, 15)
             Click(C)
             Assert.True(C.Checked)
             Assert.True(R.Checked)
+            Assert.True(Pixels(Painted(C), Box).Exists(AddressOf IsOrange))
             Click(C)
             Assert.False(C.Checked)
+            Assert.False(Pixels(Painted(C), Box).Exists(AddressOf IsOrange))
         End Using
     End Sub
 

@@ -49,9 +49,9 @@ Partial Friend NotInheritable Class CHCombobox
             ' With nothing selected the first item is shown, and with an empty list the
             ' placeholder "A" is drawn.
             If SelectedIndex <> -1 Then
-                G.DrawString(Items(SelectedIndex), Font, New SolidBrush(Color.Orange), 4, Height \ 2 - Y \ 2) ' Text
+                G.DrawString(Items(SelectedIndex).ToString, Font, New SolidBrush(Color.Orange), 4, Height \ 2 - Y \ 2) ' Text
             ElseIf Items Is Nothing = False And Items.Count > 0 Then
-                G.DrawString(Items(0), Font, New SolidBrush(Color.Orange), 4, Height \ 2 - Y \ 2) ' Text
+                G.DrawString(Items(0).ToString, Font, New SolidBrush(Color.Orange), 4, Height \ 2 - Y \ 2) ' Text
             Else
                 G.DrawString("A", Font, New SolidBrush(Color.Orange), 4, Height \ 2 - Y \ 2) ' Text
             End If
@@ -61,9 +61,9 @@ Partial Friend NotInheritable Class CHCombobox
             G.FillPolygon(Brushes.Orange, Triangle(New Point(Width - 14, Height \ 2 - 1), New Size(5, 3))) ' Arrow
         Else
             If SelectedIndex <> -1 Then
-                G.DrawString(Items(SelectedIndex), Font, New SolidBrush(Color.Silver), 4, Height \ 2 - Y \ 2) ' Text
+                G.DrawString(Items(SelectedIndex).ToString, Font, New SolidBrush(Color.Silver), 4, Height \ 2 - Y \ 2) ' Text
             ElseIf Items Is Nothing = False And Items.Count > 0 Then
-                G.DrawString(Items(0), Font, New SolidBrush(Color.Silver), 4, Height \ 2 - Y \ 2) ' Text
+                G.DrawString(Items(0).ToString, Font, New SolidBrush(Color.Silver), 4, Height \ 2 - Y \ 2) ' Text
             Else
                 G.DrawString("A", Font, New SolidBrush(Color.Silver), 4, Height \ 2 - Y \ 2) ' Text
             End If
@@ -83,7 +83,7 @@ Partial Friend NotInheritable Class CHCombobox
         G.DrawLine(New Pen(Color.FromArgb(50, 50, 50)), Width - 2, 1, Width - 2, Height)
 
         ' Finalize
-        e.Graphics.DrawImage(B.Clone, 0, 0)
+        e.Graphics.DrawImage(B, 0, 0)
         G.Dispose() : B.Dispose()
     End Sub
     Protected Overrides Sub OnDrawItem(ByVal e As DrawItemEventArgs)

@@ -49,16 +49,17 @@ Public Class CHEditField
             S = .MeasureString(Text, Font)
 
             If Enabled Then
-                e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias ' Smooth text
+                .TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias ' Smooth text
                 ' The caption is centred in that strip, orange when enabled and silver when
                 ' disabled.
                 .DrawString(Text, Font, Brushes.Orange, 4, CSng(LabelHeight / 2 - S.Height / 2 - 1)) ' Text
             Else
-                e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias ' Smooth text
+                .TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias ' Smooth text
                 .DrawString(Text, Font, Brushes.Silver, 4, CSng(LabelHeight / 2 - S.Height / 2 - 1)) ' Text
             End If
         End With
         e.Graphics.DrawImage(B, 0, 0)
+        G.Dispose() : B.Dispose()
     End Sub
 #End Region
 

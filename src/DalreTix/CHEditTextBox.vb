@@ -162,6 +162,7 @@ Friend NotInheritable Class CHEditTextBox
 
     Private Sub ComboBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt.KeyPress
 
+        RemoveHandler Txt.KeyPress, New KeyPressEventHandler(AddressOf MyBase_KeyPress)
         AddHandler Txt.KeyPress, New KeyPressEventHandler(AddressOf MyBase_KeyPress)
     End Sub
 

@@ -73,7 +73,7 @@ Friend NotInheritable Class CHTabControlNonTransparent
             G.DrawLine(ToPen(C3), New Point(R.X + R.Width - 1, R.Y + 1), New Point(R.X + R.Width - 1, R.Y + R.Height - 1))
             G.DrawString(TabPages(SelectedIndex).Text, New Font("Arial", 8, FontStyle.Bold), ToBrush(Color.Orange), R, New StringFormat() With {.LineAlignment = StringAlignment.Center, .Alignment = StringAlignment.Center})
         End If
-        e.Graphics.DrawImage(B.Clone(), 0, 0)
+        e.Graphics.DrawImage(B, 0, 0)
         G.Dispose() : B.Dispose()
     End Sub
 End Class
@@ -150,7 +150,7 @@ Friend NotInheritable Class CHTabControl
             G.DrawLine(ToPen(C3), New Point(R.X + R.Width - 1, R.Y + 1), New Point(R.X + R.Width - 1, R.Y + R.Height - 1))
             G.DrawString(TabPages(SelectedIndex).Text, New Font("Arial", 8, FontStyle.Bold), ToBrush(Color.Orange), R, New StringFormat() With {.LineAlignment = StringAlignment.Center, .Alignment = StringAlignment.Center})
         End If
-        e.Graphics.DrawImage(B.Clone(), 0, 0)
+        e.Graphics.DrawImage(B, 0, 0)
         G.Dispose() : B.Dispose()
     End Sub
 End Class
@@ -185,20 +185,22 @@ Friend NotInheritable Class CHGroupBox
         Dim LGB1 As LinearGradientBrush
 
         LGB1 = New LinearGradientBrush(ClientRectangle, Color.FromArgb(50, 50, 50), Color.FromArgb(40, 40, 40), 90.0F)
-        G.DrawPath(New Pen(LGB1), Draw.RoundRect(New Rectangle(1, 7, Width - 3, Height - 9), 8))
-        LGB1.Dispose()
+        Dim P1 As New Pen(LGB1)
+        G.DrawPath(P1, Draw.RoundRect(New Rectangle(1, 7, Width - 3, Height - 9), 8))
+        LGB1.Dispose() : P1.Dispose()
 
         Dim LG As LinearGradientBrush
 
         LG = New LinearGradientBrush(R1, Color.FromArgb(30, 30, 30), Color.FromArgb(35, 35, 35), 90.0F)
         G.FillPath(LG, Draw.RoundRect(R1, 8))
         LG.Dispose()
-        G.DrawPath(New Pen(New SolidBrush(Color.FromArgb(50, 50, 50))), Draw.RoundRect(R1, 8))
+        Dim P2 As New Pen(Color.FromArgb(50, 50, 50))
+        G.DrawPath(P2, Draw.RoundRect(R1, 8))
         Dim F As New Font("Arial", 11, FontStyle.Bold)
-        G.DrawString(Text, F, New SolidBrush(Color.Orange), R1, New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+        G.DrawString(Text, F, Brushes.Orange, R1, New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
 
-        e.Graphics.DrawImage(B.Clone(), 0, 0)
-        G.Dispose() : B.Dispose()
+        e.Graphics.DrawImage(B, 0, 0)
+        G.Dispose() : B.Dispose() : F.Dispose() : P2.Dispose()
     End Sub
 End Class
 End Namespace
