@@ -1,7 +1,7 @@
 Imports DalreTix
 
 ''' <summary>
-''' The four mends of controls that gave a wrong result.
+''' The mends of controls that gave a wrong result.
 ''' </summary>
 Public Class MendTests
     <Fact>
