@@ -90,7 +90,7 @@ Partial Friend NotInheritable Class CHCombobox
         ' Index is -1 when there is no item to draw, and Items(-1) would throw.
         If e.Index < 0 Then Exit Sub
         e.DrawBackground()
-        If e.State = DrawItemState.Selected Or e.State = 25 Then
+        If e.State = DrawItemState.Selected Or e.State = (DrawItemState.Selected Or DrawItemState.Checked Or DrawItemState.Focus) Then
             ' Selected
             e.Graphics.FillRectangle(Brushes.Black, e.Bounds)
             Dim SelectedRect As New Rectangle(e.Bounds.Location, New Size(e.Bounds.Width - 1, e.Bounds.Height))

@@ -28,7 +28,7 @@ Public Class CHEditField
 #End Region
 
     Sub New()
-        SetStyle(CType(139270, ControlStyles), True)
+        SetStyle(ControlStyles.UserPaint Or ControlStyles.Opaque Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer, True)
 
         Font = New Font("Arial", 7)
         Size = New Size(150, 50)
