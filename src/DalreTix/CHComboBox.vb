@@ -111,14 +111,14 @@ Partial Friend NotInheritable Class CHCombobox
     ''' Switching the style away and back rebuilds the box after the list closes. DoEvents runs
     ''' queued messages between the two changes, so other handlers may fire here.
     ''' </summary>
-    Private Sub GhostComboBox_DropDownClosed(sender As Object, e As EventArgs) Handles MyBase.DropDownClosed
+    Private Sub CHCombobox_DropDownClosed(sender As Object, e As EventArgs) Handles MyBase.DropDownClosed
         DropDownStyle = ComboBoxStyle.Simple
         Application.DoEvents()
         DropDownStyle = ComboBoxStyle.DropDownList
     End Sub
 
     ' Methods
-    Private Sub GhostCombo_TextChanged(sender As Object, e As EventArgs) Handles Me.TextChanged
+    Private Sub CHCombobox_TextChanged(sender As Object, e As EventArgs) Handles Me.TextChanged
         ' The shown text follows the selection, so repaint it.
         Invalidate()
     End Sub

@@ -35,7 +35,7 @@ Public Class CHEditField
     End Sub
 
 #Region " Draw Control "
-    Private Sub GruppeBoks_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub CHEditField_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' The caption strip height follows the font: Arial 7 gives 7 + 4 = 11 pixels.
         Dim LabelHeight As Integer = Me.Font.Size + 4
         Dim B As New Bitmap(Width, Height)

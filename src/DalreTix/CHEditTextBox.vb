@@ -160,7 +160,7 @@ Friend NotInheritable Class CHEditTextBox
 
     End Sub
 
-    Private Sub ComboBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt.KeyPress
+    Private Sub Txt_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt.KeyPress
 
         RemoveHandler Txt.KeyPress, New KeyPressEventHandler(AddressOf MyBase_KeyPress)
         AddHandler Txt.KeyPress, New KeyPressEventHandler(AddressOf MyBase_KeyPress)
