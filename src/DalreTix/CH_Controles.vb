@@ -116,7 +116,7 @@ Namespace DalreTix
         End Sub
         Public Sub AddItem(ByVal item As Object)
             LBox.Items.Remove("")
-            Dim i As Integer = LBox.Items.Add(item)
+            LBox.Items.Add(item)
             Invalidate()
         End Sub
     End Class
@@ -170,7 +170,7 @@ Namespace DalreTix
         Inherits ThemeControl154
         Private X As Integer
         Sub New()
-            Size = New Point(18, 18)
+            Size = New Size(18, 18)
             BackColor = Color.Transparent
         End Sub
         Private _Checked As Boolean
@@ -240,7 +240,7 @@ Namespace DalreTix
         Inherits ThemeControl154
         Private X As Integer
         Sub New()
-            Size = New Point(18, 18)
+            Size = New Size(18, 18)
             BackColor = Color.Transparent
         End Sub
         Private _Checked As Boolean
@@ -349,13 +349,13 @@ Namespace DalreTix
             Txt.Text = ""
             Size = New Size(100, 30)
         End Sub
-        Private _Mulitline As Boolean
+        Private _Multiline As Boolean
         Property Multiline As Boolean
             Get
-                Return _Mulitline
+                Return _Multiline
             End Get
             Set(ByVal v As Boolean)
-                _Mulitline = v
+                _Multiline = v
                 Txt.Multiline = v
             End Set
         End Property
