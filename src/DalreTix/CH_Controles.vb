@@ -12,9 +12,7 @@ Namespace DalreTix
         Sub New()
             Controls.Add(LBox)
             Size = New Size(125, 150)
-            ' 33% is an Integer literal, so this is the gray (33, 33, 33). The other % values work
-            ' the same way.
-            LBox.BackColor = Color.FromArgb(33%, 33%, 33%)
+            LBox.BackColor = Color.FromArgb(33, 33, 33)
             LBox.BorderStyle = BorderStyle.None
             LBox.DrawMode = Windows.Forms.DrawMode.OwnerDrawVariable
             LBox.Location = New Point(9, 8)
@@ -72,13 +70,13 @@ Namespace DalreTix
             LBox.Height = Height - 22
         End Sub
         Protected Overrides Sub PaintHook()
-            G.Clear(Color.FromArgb(19%, 19%, 19%))
-            DrawGradient(Color.Silver, Color.FromArgb(33%, 33%, 33%), 1, 1, Width \ 2, 12, True)
-            DrawGradient(Color.Silver, Color.FromArgb(33%, 33%, 33%), 1, 8, 14, Height \ 2)
-            DrawGradient(Color.Silver, Color.FromArgb(33%, 33%, 33%), Width - 2, 1, 1, Height \ 2, True)
-            DrawGradient(Color.Silver, Color.FromArgb(33%, 33%, 33%), Width - 2, Height \ 2, 1, Height \ 2)
+            G.Clear(Color.FromArgb(19, 19, 19))
+            DrawGradient(Color.Silver, Color.FromArgb(33, 33, 33), 1, 1, Width \ 2, 12, True)
+            DrawGradient(Color.Silver, Color.FromArgb(33, 33, 33), 1, 8, 14, Height \ 2)
+            DrawGradient(Color.Silver, Color.FromArgb(33, 33, 33), Width - 2, 1, 1, Height \ 2, True)
+            DrawGradient(Color.Silver, Color.FromArgb(33, 33, 33), Width - 2, Height \ 2, 1, Height \ 2)
             G.DrawRectangle(Pens.Black, 1, 1, Width - 3, Height - 3)
-            G.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(33%, 33%, 33%)), 1, 1, Width - 2, Height - 2)
+            G.DrawRectangle(New System.Drawing.Pen(Color.FromArgb(33, 33, 33)), 1, 1, Width - 2, Height - 2)
             LBox.Size = New Size(Width - 7, Height - 7)
         End Sub
         Private Sub DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles LBox.DrawItem
@@ -228,7 +226,7 @@ Namespace DalreTix
             G.Clear(BackColor)
             ' The 16 px ring centered at (8, 9) gets a 10 px dot at (3, 4), which has the same
             ' center, so the dot sits in the middle.
-            G.DrawEllipse(New Pen(Color.FromArgb(33%, 33%, 33%)), 0, 1, 16, 16)
+            G.DrawEllipse(New Pen(Color.FromArgb(33, 33, 33)), 0, 1, 16, 16)
             If _Checked Then
                 G.FillEllipse(New SolidBrush(Color.Orange), 3, 4, 10, 10)
             End If
@@ -273,7 +271,7 @@ Namespace DalreTix
         Protected Overrides Sub PaintHook()
             G.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
             G.Clear(BackColor)
-            G.DrawRectangle(New Pen(Color.FromArgb(33%, 33%, 33%)), 0, 0, 16, 16)
+            G.DrawRectangle(New Pen(Color.FromArgb(33, 33, 33)), 0, 0, 16, 16)
             If _Checked Then
                 ' The mark is √, which Tahoma holds, so no symbol font is needed.
                 G.DrawString(CStr(ChrW(&H221A)), New System.Drawing.Font("Tahoma", 6.0F, FontStyle.Bold), Brushes.Orange, 0.0F, 1.0F)
@@ -314,8 +312,8 @@ Namespace DalreTix
             P2 = New Pen(Me.GetColor("CCP2"))
         End Sub
         Protected Overrides Sub PaintHook()
-            G.Clear(Color.FromArgb(19%, 19%, 19%))
-            DrawBorders(New Pen(Color.FromArgb(33%, 33%, 33%)))
+            G.Clear(Color.FromArgb(19, 19, 19))
+            DrawBorders(New Pen(Color.FromArgb(33, 33, 33)))
             If Enabled Then
                 Select Case State
                     Case MouseState.Down
@@ -386,7 +384,7 @@ Namespace DalreTix
             Txt.BackColor = Color.FromArgb(50, 50, 50)
         End Sub
         Protected Overrides Sub PaintHook()
-            G.Clear(Color.FromArgb(19%, 19%, 19%))
+            G.Clear(Color.FromArgb(19, 19, 19))
             ' For the default 100 x 30 control at (5, 8) this gives 89 x 16 for the inner box.
             Txt.Size = New Size(Width - 11, Height - 14)
             ' Unless Multiline is True, the height is forced back to 30 on every paint, whatever
@@ -404,9 +402,9 @@ Namespace DalreTix
             Else
                 Txt.ForeColor = Color.Silver
             End If
-            G.FillRectangle(New SolidBrush(Color.FromArgb(15%, 15%, 15%)), New Rectangle(4, 4, Width - 8, Height - 8))
-            DrawBorders(New Pen(Color.FromArgb(33%, 33%, 33%)), 2)
-            DrawCorners(Color.FromArgb(19%, 19%, 19%), New Rectangle(5, 5, Width - 9, Height - 9))
+            G.FillRectangle(New SolidBrush(Color.FromArgb(15, 15, 15)), New Rectangle(4, 4, Width - 8, Height - 8))
+            DrawBorders(New Pen(Color.FromArgb(33, 33, 33)), 2)
+            DrawCorners(Color.FromArgb(19, 19, 19), New Rectangle(5, 5, Width - 9, Height - 9))
         End Sub
         ''' <summary>
         ''' Each setter copies into the other side, and a control's Text setter raises TextChanged
