@@ -55,7 +55,7 @@ Friend NotInheritable Class CHTabControlNonTransparent
         G.DrawRectangle(ToPen(C2), 0, ItemSize.Height, Width - 1, Height - ItemSize.Height - 1)
         ' Inner highlight is inset 1 px inside the grey frame. For a 300x200 control with
         ' ItemSize.Height 20, it spans (1,21) to (299,197).
-        G.DrawRectangle(ToPen(C3), 0 + 1, ItemSize.Height + 1, Width - 2, Height - ItemSize.Height - 3)
+        G.DrawRectangle(ToPen(C3), 1, ItemSize.Height + 1, Width - 2, Height - ItemSize.Height - 3)
         ' SelectedIndex is -1 when there are no tabs, so no raised tab is drawn.
         If SelectedIndex <> -1 Then
             ' The selected tab is widened 2 px on each side. For example, (10,0,80,20) becomes
@@ -138,7 +138,7 @@ Friend NotInheritable Class CHTabControl
         Next
         G.FillRectangle(ToBrush(C1), 0, ItemSize.Height, Width, Height)
         G.DrawRectangle(ToPen(C2), 0, ItemSize.Height, Width - 1, Height - ItemSize.Height - 1)
-        G.DrawRectangle(ToPen(C3), 0 + 1, ItemSize.Height + 1, Width - 2, Height - ItemSize.Height - 3)
+        G.DrawRectangle(ToPen(C3), 1, ItemSize.Height + 1, Width - 2, Height - ItemSize.Height - 3)
         If SelectedIndex <> -1 Then
             Dim R As Rectangle = New Rectangle(GetTabRect(SelectedIndex).X - 2, GetTabRect(SelectedIndex).Y, GetTabRect(SelectedIndex).Width + 4, GetTabRect(SelectedIndex).Height)
             G.FillRectangle(ToBrush(C1), New Rectangle(R.X + 2, R.Y + 2, R.Width - 2, R.Height))
