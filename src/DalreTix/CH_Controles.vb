@@ -274,7 +274,7 @@ Namespace DalreTix
             G.DrawRectangle(New Pen(Color.FromArgb(33, 33, 33)), 0, 0, 16, 16)
             If _Checked Then
                 ' The mark is √, which Tahoma holds, so no symbol font is needed.
-                G.DrawString(CStr(ChrW(&H221A)), New System.Drawing.Font("Tahoma", 6.0F, FontStyle.Bold), Brushes.Orange, 0.0F, 1.0F)
+                G.DrawString(ChrW(&H221A), New System.Drawing.Font("Tahoma", 6.0F, FontStyle.Bold), Brushes.Orange, 0.0F, 1.0F)
             End If
             G.DrawString(Text, Font, Brushes.Orange, 19.0F, 1.0F)
         End Sub
